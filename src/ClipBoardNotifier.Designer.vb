@@ -1,0 +1,12 @@
+Partial Class ClipBoardNotifier
+    Inherits System.Windows.Forms.UserControl
+
+    'Handle the Dispose Event by removing the control from the clipboard chain
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            ChangeClipboardChain(Me.Handle, fpChainedWindowHandle)
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+End Class
