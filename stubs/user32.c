@@ -78,7 +78,7 @@ int ChangeClipboardChain(intptr_t remove, intptr_t next)
 {
     if (remove == first)
         first = next;
-    else if (first)
+    else
         SendMessage(first, WM_CHANGECBCHAIN, remove, next);
     return 1;
 }

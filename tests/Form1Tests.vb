@@ -28,8 +28,12 @@ Public Class Form1Tests
         Return True
     End Function
 
+    Private Shared Function Colour(image As Image) As Color
+        Return CType(image, Bitmap).GetPixel(8, 8)
+    End Function
+
     Private Shared Function Shows(form As Form1, imgidx As Integer) As Boolean
-        Return CType(form.Panel1.BackgroundImage, Bitmap).GetPixel(8, 8) = CType(form.ImageList1.Images(imgidx), Bitmap).GetPixel(8, 8)
+        Return Colour(form.Panel1.BackgroundImage) = Colour(form.ImageList1.Images(imgidx))
     End Function
 
     ' Types the address and waits until its check has reported back and Form1 has handled it.
@@ -48,7 +52,7 @@ Public Class Form1Tests
         Assert.Equal("IP connection tester", form.Text)
         Assert.True(form.ListView1.Visible And form.TextBox1.Visible And form.Panel1.Visible)
         Assert.True(Shows(form, 0))
-        Assert.NotEqual(CType(form.ImageList1.Images(0), Bitmap).GetPixel(8, 8), CType(form.ImageList1.Images(1), Bitmap).GetPixel(8, 8))
+        Assert.NotEqual(Colour(form.ImageList1.Images(0)), Colour(form.ImageList1.Images(1)))
         form.Close()
     End Sub
 
