@@ -45,15 +45,16 @@ Partial Public Class ClipBoardNotifier
             'window in the Windows Clipboard Change Chain
             SendMessage(fpChainedWindowHandle, m.Msg, m.WParam, m.LParam)
         ElseIf m.Msg = WM_CHANGECBCHAIN Then
-            'The clipboard chain has changed.   Send the
-            'WM_CHANGECBCHAIN message to the next window in the
-            'Windows Clipboard Change Chain
-            SendMessage(fpChainedWindowHandle, m.Msg, m.WParam, m.LParam)
             'Set Clipboard chain in case next window has changed
             If m.WParam = fpChainedWindowHandle Then
                 ' When the next viewer leaves, wParam is that viewer and lParam is its successor,
                 ' so the stored link skips past it.
                 fpChainedWindowHandle = m.LParam
+            Else
+                'The clipboard chain has changed.   Send the
+                'WM_CHANGECBCHAIN message to the next window in the
+                'Windows Clipboard Change Chain
+                SendMessage(fpChainedWindowHandle, m.Msg, m.WParam, m.LParam)
             End If
         End If
     End Sub

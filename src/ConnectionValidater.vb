@@ -12,13 +12,14 @@ Public Class ConnectionValidater
         Dim t As connectattempt = value.AsyncState
         Dim b As Boolean
         Try
+            t.client.EndConnect(value)
             Dim stream As NetworkStream = t.client.GetStream
             b = stream.CanRead()
-            t.client.EndConnect(value)
             t.client.Close()
             stream.Close()
         Catch
             b = False
+            t.client.Close()
         End Try
         RaiseEvent GotResult(t.address, b)
     End Sub

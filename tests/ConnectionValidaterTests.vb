@@ -33,6 +33,12 @@ Public Class ConnectionValidaterTests
         Dim closed = Address(listener)
         listener.Stop()
         Assert.Equal(closed & " False", Check(closed))
+        ' A failed check closes its socket, so checks repeated as Timer1 does leave none open.
+        Dim open = Directory.GetFileSystemEntries("/proc/self/fd").Length
+        For i = 1 To 20
+            Check(closed)
+        Next
+        Assert.InRange(Directory.GetFileSystemEntries("/proc/self/fd").Length, 0, open + 10)
     End Sub
 
     <Fact>
