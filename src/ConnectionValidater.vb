@@ -25,23 +25,23 @@ Public Class ConnectionValidater
     End Sub
 
     Public Sub BeginValidating(ByVal address As String)
-        Dim contype As New connectattempt
-        contype.client = New TcpClient
-        contype.address = address
+        Dim attempt As New connectattempt
+        attempt.client = New TcpClient
+        attempt.address = address
         Dim port As Integer = 25565
         If address.Contains(":") Then
             ' Everything after the first colon is taken as the port text.
-            Dim towrite As String = address.Remove(0, address.IndexOf(":") + 1)
+            Dim porttext As String = address.Remove(0, address.IndexOf(":") + 1)
             ' TryParse sets port to 0 when the text is not a number, so the default has to be set
             ' again.
-            If Integer.TryParse(towrite, port) = False Then
+            If Integer.TryParse(porttext, port) = False Then
                 port = 25565
             End If
             ' Drops the colon and the port text. For "host:8080" (9 chars) with a port text of 4
             ' chars, removing from index 4 leaves "host".
-            address = address.Remove(address.Length - towrite.Length - 1)
+            address = address.Remove(address.Length - porttext.Length - 1)
         End If
-        contype.client.BeginConnect(address, port, AddressOf OnConnect, contype)
+        attempt.client.BeginConnect(address, port, AddressOf OnConnect, attempt)
     End Sub
 
 End Class
