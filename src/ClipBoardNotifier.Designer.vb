@@ -4,7 +4,7 @@ Partial Class ClipBoardNotifier
     'Handle the Dispose Event by removing the control from the clipboard chain
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing Then
-            ChangeClipboardChain(Me.Handle, fpChainedWindowHandle)
+            ChangeClipboardChain(Me.Handle, nextViewerHandle)
         End If
         MyBase.Dispose(disposing)
     End Sub

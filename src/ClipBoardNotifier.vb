@@ -5,7 +5,7 @@ Partial Public Class ClipBoardNotifier
     Const WM_CHANGECBCHAIN As Integer = 781
 
     'Declare handle for the next window in the clipboard viewer chain
-    Dim fpChainedWindowHandle As IntPtr
+    Dim nextViewerHandle As IntPtr
 
     'Link the Windows API for setting a window as a clipboard viewer and 
     'sending the Window Message. Also link to function that removes the control
@@ -28,7 +28,7 @@ Partial Public Class ClipBoardNotifier
         MyBase.OnCreateControl()
         ' The returned handle is the viewer that was first in the chain before this control.
         ' Messages are forwarded to it, and it gets this control's place back on dispose.
-        fpChainedWindowHandle = SetClipboardViewer(Me.Handle)
+        nextViewerHandle = SetClipboardViewer(Me.Handle)
     End Sub
 
     'In order to detect the clipboard change event this method must be overridden.
@@ -43,18 +43,18 @@ Partial Public Class ClipBoardNotifier
             RaiseEvent ClipBoardChanged()
             'Send the WM_DRAWCLIPBOARD message to the next
             'window in the Windows Clipboard Change Chain
-            SendMessage(fpChainedWindowHandle, m.Msg, m.WParam, m.LParam)
+            SendMessage(nextViewerHandle, m.Msg, m.WParam, m.LParam)
         ElseIf m.Msg = WM_CHANGECBCHAIN Then
             'Set Clipboard chain in case next window has changed
-            If m.WParam = fpChainedWindowHandle Then
+            If m.WParam = nextViewerHandle Then
                 ' When the next viewer leaves, wParam is that viewer and lParam is its successor,
                 ' so the stored link skips past it.
-                fpChainedWindowHandle = m.LParam
+                nextViewerHandle = m.LParam
             Else
                 'The clipboard chain has changed.   Send the
                 'WM_CHANGECBCHAIN message to the next window in the
                 'Windows Clipboard Change Chain
-                SendMessage(fpChainedWindowHandle, m.Msg, m.WParam, m.LParam)
+                SendMessage(nextViewerHandle, m.Msg, m.WParam, m.LParam)
             End If
         End If
     End Sub
