@@ -43,8 +43,7 @@ Public Class Form1
 
     Private Sub ClipBoardNotifier1_ClipBoardChanged() Handles ClipBoardNotifier1.ClipBoardChanged
         If Clipboard.ContainsText Then
-            Dim txt As String = Clipboard.GetText
-            TextBox1.Text = txt
+            TextBox1.Text = Clipboard.GetText
         End If
     End Sub
 
